@@ -51,7 +51,9 @@ Public Class ACTApplication
         Registy = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(cACTInstallationRegKey)
 
         ' A missing key or a missing value both give "".
-        If Not Registy Is Nothing Then Return CStr(Registy.GetValue(cACTInstallationRegValue, ""))
+        Using Registy
+            If Not Registy Is Nothing Then Return CStr(Registy.GetValue(cACTInstallationRegValue, ""))
+        End Using
 
         Return ""
     End Function
@@ -179,7 +181,9 @@ Public Class ACTApplication
             objMScope = New ManagementScope("\\localhost", oManagementScope)
             oObjectQuery = New ObjectQuery(WMIQuery)
             oMOSearcher = New ManagementObjectSearcher(objMScope, oObjectQuery)
-            objMProcesses = oMOSearcher.Get
+            Using oMOSearcher
+                objMProcesses = oMOSearcher.Get
+            End Using
         Catch Ex As Exception
             MsgBox(String.Format("Es ist ein Fehler bei der WMI-Abfrage '{0}' aufgetreten.", WMIQuery) & vbCrLf & Ex.Message, MsgBoxStyle.Exclamation)
             Return Nothing
@@ -205,31 +209,35 @@ Public Class ACTApplication
         Dim arrArgs(2) As String
         Dim objManageObject As ManagementObject
 
-        Try
-            For Each objManageObject In colMProcesses
-                Try
-                    objManageObject.InvokeMethod("GetOwner", arrArgs)
-                Catch Ex As Exception
-                    MsgBox("Fehler bei Methode GetProcessID (GetOwner):" & vbCrLf & Ex.Message, MsgBoxStyle.Exclamation)
-                End Try
-                ' GetOwner can fail or leave the slots empty, so nulls become "" before ToLower is
-                ' called.
-                If arrArgs(0) Is Nothing Then
-                    arrArgs(0) = ""
-                End If
-                If arrArgs(1) Is Nothing Then
-                    arrArgs(1) = ""
-                End If
-                ' Owner names are compared without regard to case, and the domain at index 1 is
-                ' never checked. The length test stops an unreadable owner, stored as "", from
-                ' matching an empty UserName. The first match wins.
-                If (arrArgs(0).ToLower = UserName.ToLower) And (arrArgs(0).Length > 0) Then
-                    Return Convert.ToInt32(objManageObject.GetPropertyValue("ProcessId"))
-                End If
-            Next
-        Catch Ex As Exception
-            MsgBox("Fehler bei Methode GetProcessID (colMProcesses):" & vbCrLf & Ex.Message & vbCrLf & "Query: " & String.Format(sQuery, sWhereClause), MsgBoxStyle.Exclamation)
-        End Try
+        Using colMProcesses
+            Try
+                For Each objManageObject In colMProcesses
+                    Using objManageObject
+                        Try
+                            objManageObject.InvokeMethod("GetOwner", arrArgs)
+                        Catch Ex As Exception
+                            MsgBox("Fehler bei Methode GetProcessID (GetOwner):" & vbCrLf & Ex.Message, MsgBoxStyle.Exclamation)
+                        End Try
+                        ' GetOwner can fail or leave the slots empty, so nulls become "" before ToLower is
+                        ' called.
+                        If arrArgs(0) Is Nothing Then
+                            arrArgs(0) = ""
+                        End If
+                        If arrArgs(1) Is Nothing Then
+                            arrArgs(1) = ""
+                        End If
+                        ' Owner names are compared without regard to case, and the domain at index 1 is
+                        ' never checked. The length test stops an unreadable owner, stored as "", from
+                        ' matching an empty UserName. The first match wins.
+                        If (arrArgs(0).ToLower = UserName.ToLower) And (arrArgs(0).Length > 0) Then
+                            Return Convert.ToInt32(objManageObject.GetPropertyValue("ProcessId"))
+                        End If
+                    End Using
+                Next
+            Catch Ex As Exception
+                MsgBox("Fehler bei Methode GetProcessID (colMProcesses):" & vbCrLf & Ex.Message & vbCrLf & "Query: " & String.Format(sQuery, sWhereClause), MsgBoxStyle.Exclamation)
+            End Try
+        End Using
 
         Return 0
 

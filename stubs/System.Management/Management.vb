@@ -22,6 +22,7 @@ Public Class ObjectQuery
 End Class
 
 Public Class ManagementObjectSearcher
+    Inherits ComponentModel.Component
     Private ReadOnly m_oQuery As ObjectQuery
 
     Public Sub New(ByVal scope As ManagementScope, ByVal query As ObjectQuery)
@@ -60,13 +61,19 @@ End Class
 
 Public Class ManagementObjectCollection
     Inherits ObjectModel.ReadOnlyCollection(Of ManagementObject)
+    Implements IDisposable
 
     Friend Sub New(ByVal Processes As IList(Of ManagementObject))
         MyBase.New(Processes)
     End Sub
+
+    ''' <summary>Holds nothing that needs releasing.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
 End Class
 
 Public Class ManagementObject
+    Inherits ComponentModel.Component
     Private ReadOnly m_iProcessId As Integer
 
     Friend Sub New(ByVal ProcessId As Integer)

@@ -40,6 +40,8 @@ Public Class ACTApplicationTests
         File.Copy("/bin/sleep", Path.Combine(sFolder, "act7.exe"))
         Dim oProcess As Process = Process.Start(New ProcessStartInfo(Path.Combine(sFolder, "act7.exe"), "60") With {.UseShellExecute = False})
         Try
+            ' Start can return before the child has become act7.exe.
+            Threading.SpinWait.SpinUntil(Function() File.ReadAllText("/proc/" & oProcess.Id & "/comm").StartsWith("act7.exe"), 5000)
             Assert.True(New ACTApplication().IsACTRunning())
         Finally
             oProcess.Kill()
