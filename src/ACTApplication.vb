@@ -18,7 +18,7 @@ Public Class ACTApplication
     ''' <summary>
     ''' Any one of these executables counts as the product running.
     ''' </summary>
-    Private Const cACTProccessQueryCondition As String = "Name = ""act7.exe"" or Name = ""act8.exe"" or Name = ""actsage.exe"""
+    Private Const cACTProcessQueryCondition As String = "Name = ""act7.exe"" or Name = ""act8.exe"" or Name = ""actsage.exe"""
 
     Private Const cACTInstallationRegKey As String = "SOFTWARE\ACT\Install"
     Private Const cACTInstallationRegValue As String = "InstallPath"
@@ -129,7 +129,7 @@ Public Class ACTApplication
     Private Function GetACTProcessID() As Integer
         ' This only counts instances owned by the current Windows user name, so another user's
         ' session on the same machine is ignored.
-        Return GetProcesssID(cACTProccessQueryCondition, Environment.UserName)
+        Return GetProcessID(cACTProcessQueryCondition, Environment.UserName)
     End Function
 
     Private Function GetACTProcess() As Process
@@ -189,12 +189,12 @@ Public Class ACTApplication
             Return Nothing
         End Try
 
-        ' Errors while enumerating the collection can surface later, and GetProcesssID catches
+        ' Errors while enumerating the collection can surface later, and GetProcessID catches
         ' them.
         GetResultFromWMIQuery = objMProcesses
     End Function
 
-    Private Function GetProcesssID(ByVal sWhereClause As String, ByVal UserName As String) As Integer
+    Private Function GetProcessID(ByVal sWhereClause As String, ByVal UserName As String) As Integer
         Dim sQuery As String
         Dim colMProcesses As ManagementObjectCollection
 
@@ -244,7 +244,7 @@ Public Class ACTApplication
     End Function
 
     Private Function ProcessExist(ByVal sWhereClause As String, ByVal UserName As String) As Boolean
-        Return GetProcesssID(sWhereClause, UserName) <> 0
+        Return GetProcessID(sWhereClause, UserName) <> 0
     End Function
 
 #End Region ' WMI Query
