@@ -47,12 +47,12 @@ Public Class ACTApplication
 
 #Region "General Methods"
     Public Function GetInstallationFolder() As String
-        Dim Registy As Microsoft.Win32.RegistryKey
-        Registy = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(cACTInstallationRegKey)
+        Dim oRegistryKey As Microsoft.Win32.RegistryKey
+        oRegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(cACTInstallationRegKey)
 
         ' A missing key or a missing value both give "".
-        Using Registy
-            If Not Registy Is Nothing Then Return CStr(Registy.GetValue(cACTInstallationRegValue, ""))
+        Using oRegistryKey
+            If Not oRegistryKey Is Nothing Then Return CStr(oRegistryKey.GetValue(cACTInstallationRegValue, ""))
         End Using
 
         Return ""
@@ -171,14 +171,14 @@ Public Class ACTApplication
 
 #Region "WMI Query"
     Private Function GetResultFromWMIQuery(ByVal WMIQuery As String) As ManagementObjectCollection
-        Dim oManagementScope As New ConnectionOptions
+        Dim oConnectionOptions As New ConnectionOptions
         Dim objMScope As ManagementScope
         Dim oObjectQuery As ObjectQuery
         Dim oMOSearcher As ManagementObjectSearcher
         Dim objMProcesses As ManagementObjectCollection
 
         Try
-            objMScope = New ManagementScope("\\localhost", oManagementScope)
+            objMScope = New ManagementScope("\\localhost", oConnectionOptions)
             oObjectQuery = New ObjectQuery(WMIQuery)
             oMOSearcher = New ManagementObjectSearcher(objMScope, oObjectQuery)
             Using oMOSearcher
