@@ -13,8 +13,7 @@ Public MustInherit Class BaseErrorMessage
 
     Public ReadOnly Property ErrorMessage() As String
         Get
-            Dim sLastError As String = m_sErrorMessage
-            Return sLastError
+            Return m_sErrorMessage
         End Get
     End Property
 
